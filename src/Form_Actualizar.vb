@@ -226,8 +226,8 @@ Public Class Form_Actualizar
             ' This step only runs when the program was started with arguments. It copies the DLL
             ' from the install folder next to this executable, and skips the copy when both paths
             ' are the same file.
-            If V_RutaAplicacion + "C1.C1Zip.4.dll" <> Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf("\")) + "\C1.C1Zip.4.dll" Then
-                FileCopy(V_RutaAplicacion + "C1.C1Zip.4.dll", Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf("\")) + "\C1.C1Zip.4.dll")
+            If V_RutaAplicacion + "C1.C1Zip.4.dll" <> Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll" Then
+                FileCopy(V_RutaAplicacion + "C1.C1Zip.4.dll", Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll")
             End If
         End If
         V_MiClase = New Clase_Actualizar()

@@ -533,7 +533,7 @@ Public Class Form_Actualizar
                     If Nodos(Nodos.Count - 1).ChildNodes(x).Name = "Version" Then
                         'El nodo version nos lleva la VersionNR + "." + SubVersionNR
                         Version = Nodos(Nodos.Count - 1).ChildNodes(x).InnerText
-                        If Version.Contains("E.V.") Or V_VersionActual.Contains("Edición Legal") Then
+                        If Version.Contains("E.V.") Or Version.Contains("Edición Legal") Then
                             EsEV = 1
                         Else
                             EsEV = 0

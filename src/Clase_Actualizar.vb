@@ -92,6 +92,7 @@ Public Class Clase_Actualizar
 
         RaiseEvent lblEstado("Comprobando el sistema...")
         If System.IO.Directory.Exists(V_RutaAplicacion & "Temp\") = False Then MkDir(V_RutaAplicacion & "Temp\")
+        Call New Clase_GestionADO().prc_ComprobarADOyVersion(V_RutaAplicacion)
 
         RaiseEvent lblEstado("Obteniendo el conjunto de ficheros...")
         EsEV = False

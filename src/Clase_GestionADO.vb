@@ -111,7 +111,7 @@ Public Class Clase_GestionADO
     Private Sub prc_InstalarADO(ByVal Fichero As String, ByVal Ruta As String)
         Try
             Dim Proceso As Process
-            Dim NameADO As String = Ruta + "temp\" + Fichero
+            Dim NameADO As String = Ruta + "Temp\" + Fichero
             If File.Exists(NameADO) = False Then
                 Dim WC As New System.Net.WebClient()
                 WC.CachePolicy = New RequestCachePolicy(RequestCacheLevel.NoCacheNoStore)

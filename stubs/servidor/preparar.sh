@@ -19,3 +19,8 @@ grep -q "descargas.example" /etc/hosts || echo "127.0.0.1 descargas.example upda
 pkill -f "servidor/servidor.py" || true
 nohup python3 "$aqui/servidor.py" "$carpeta" "$cert" "$clave" >/tmp/actualizador-servidor.log 2>&1 &
 sleep 1
+# The Access Database Engine installers are the outside-programs stand-in.
+dotnet build "$aqui/../ProgramaExterno" -o /tmp/programa-externo -v q -nologo >/dev/null
+for nombre in AccessDatabaseEngine_2010_x86.exe AccessDatabaseEngine_2010_X64.exe; do
+  cp /tmp/programa-externo/ProgramaExterno.exe "$carpeta/revisiones/$nombre"
+done

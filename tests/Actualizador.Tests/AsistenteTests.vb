@@ -1,0 +1,196 @@
+Imports System.Diagnostics
+
+''' <summary>The jobs, run as users run them: the built updater started under Mono on the display.</summary>
+Public Class AsistenteTests
+    Private Const CONTASOL As String = "{85C468DA-F5E3-46A5-9B33-115FE49F0317}"
+
+    ''' <summary>An install folder holding C1.C1Zip.4.dll, and the updater copied to a folder of its own.</summary>
+    Private Function Preparar(ByRef Instalacion As String) As String
+        Instalacion = CarpetaNueva()
+        File.Copy(Path.Combine(Salida, "C1.C1Zip.4.dll"), Instalacion & "C1.C1Zip.4.dll")
+        Return CopiarActualizador(CarpetaNueva())
+    End Function
+
+    <Fact>
+    Public Sub InicioConfiguraElAsistenteParaElProducto()
+        Dim Instalacion As String = Nothing
+        Dim P = Lanzar(Preparar(Instalacion), "TPVSOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Assert.True(Aparece("TPVSOL actualización - Asistente de actualización"))
+            Assert.True(Aparece("Bienvenido a la actualización de TPVSOL"))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NumeroDeCamposIncorrectoLoDice()
+        Dim Instalacion As String = Nothing
+        Dim P = Lanzar(Preparar(Instalacion), "CONTASOL|0|0|2024|1|0.0|2025|0|0.5")
+        Try
+            ' A message box shows its text, "El número de parámetros es incorrecto.", in no window name
+            ' that xdotool reads: its title and button are checked, then the wizard left unconfigured.
+            Assert.True(Aparece("Actualizador"))
+            Pulsar("OK")
+            Assert.True(Aparece("[APLICACION] [TIPO] - Asistente de actualización"))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CancelarPreguntaYCierra()
+        Dim Instalacion As String = Nothing
+        Dim P = Lanzar(Preparar(Instalacion), "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Cancelar")
+            Assert.True(Aparece("CONTASOL - Asistente de instalación"))
+            Pulsar("Yes")
+            Assert.True(P.WaitForExit(20000))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ActualizarYFinalizarEjecutandoElProducto()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        Paquetes.Servir()
+        File.WriteAllText(Instalacion & "a.txt", "vieja")
+        CopiarProgramaExterno(Instalacion & "ContaSOL.exe")
+        RegistrarProducto(CONTASOL, Instalacion)
+        Dim P = Lanzar(Exe, "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Actualizar >")
+            Assert.True(Aparece("CONTASOL Finalizado - Asistente de instalación", 120))
+            Assert.Equal("0.5", File.ReadAllText(Instalacion & "a.txt"))
+            Pulsar("Ejecutar CONTASOL")
+            Pulsar("Finalizar")
+            Assert.True(P.WaitForExit(20000))
+            Assert.Contains("ContaSOL.exe", File.ReadAllText(Instalacion & "programas.log"))
+        Finally
+            Terminar(P)
+            QuitarProducto(CONTASOL)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FinalizarSinElEjecutableLoDice()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        RegistrarProducto(CONTASOL, Instalacion)
+        Dim P = Lanzar(Exe, "CONTASOL|0|0|2025|0|0.5|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Actualizar >")
+            Pulsar("Ejecutar CONTASOL")
+            Pulsar("Finalizar")
+            Assert.True(Aparece("Actualizador"))
+            Pulsar("OK")
+            Assert.True(P.WaitForExit(20000))
+        Finally
+            Terminar(P)
+            QuitarProducto(CONTASOL)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProductoFusionadoYaInstaladoSoloAvisaYCierra()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        RegistrarProducto(CONTASOL, Instalacion)
+        Dim P = Lanzar(Exe, "ESTIMASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Assert.True(Aparece("ESTIMASOL AHORA ES CONTASOL"))
+            Assert.True(Aparece("Necesito más información"))
+            Pulsar("Cerrar")
+            Assert.True(P.WaitForExit(20000))
+        Finally
+            Terminar(P)
+            QuitarProducto(CONTASOL)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProductoFusionadoSinElOtroSigueAlInicio()
+        Dim Instalacion As String = Nothing
+        Dim P = Lanzar(Preparar(Instalacion), "GESTORSOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Assert.True(Aparece("GESTORSOL AHORA ES FACTUSOL"))
+            Assert.Empty(Ventanas("Necesito más información"))
+            Pulsar("Actualizar >")
+            Assert.True(Aparece("Bienvenido a la actualización de FACTUSOL"))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SinArgumentosRelanzaLaCopiaDesdeLaInstalacion()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        File.Move(Exe, Path.Combine(Path.GetDirectoryName(Exe), "CONTASOL_Actualizar.exe"))
+        Exe = Path.Combine(Path.GetDirectoryName(Exe), "CONTASOL_Actualizar.exe")
+        CopiarActualizador(Instalacion)
+        Dim Actual = CarpetaNueva()
+        File.WriteAllText(Actual & If(Environment.Is64BitOperatingSystem, "contasol202564xrevision.xml", "contasol2025revision.xml"),
+                          "<Revisiones><Descarga><Version>2024</Version><Revision>0.9</Revision></Descarga>" &
+                          "<Descarga><Version>2025</Version><Revision>0.5</Revision></Descarga></Revisiones>")
+        RegistrarProducto(CONTASOL, Instalacion)
+        Dim P = Lanzar(Exe, "", Actual)
+        Try
+            Assert.True(P.WaitForExit(30000))
+            Assert.True(File.Exists(Instalacion & "alnoMex_Update.exe"))
+            Assert.True(Aparece("CONTASOL actualización - Asistente de actualización"))
+            Dim Campos = "CONTASOL|" & If(Environment.Is64BitOperatingSystem, "1", "0") & "|0|2024|1|0.0|2025|0|0.5|" & Instalacion
+            Assert.Contains(Campos, LineasDeOrden().Single(Function(l) l.Contains("alnoMex_Update.exe")))
+        Finally
+            Terminar(P)
+            QuitarProducto(CONTASOL)
+            For Each Copia In Process.GetProcesses().Where(Function(x) LineaDeOrden(x.Id).Contains(Instalacion & "alnoMex_Update.exe"))
+                Terminar(Copia)
+            Next
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("Otro_Actualizar.exe")>
+    <InlineData("NOMINASOL_Actualizar.exe")>
+    Public Sub SinArgumentosSinProductoOSinRutaLoDiceYTermina(Nombre As String)
+        Dim Exe = CopiarActualizador(CarpetaNueva(), Nombre)
+        Dim P = Lanzar(Exe, "")
+        Try
+            Assert.True(Aparece("Actualizador"))
+            Pulsar("OK")
+            Assert.True(P.WaitForExit(20000))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ComponentesAdicionalesSeDescarganYTermina()
+        Dim Instalacion As String = Nothing
+        Dim P = Lanzar(Preparar(Instalacion), "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion & "|x")
+        Try
+            Assert.True(Aparece("CONTASOL - Componentes adicionales"))
+            Assert.True(P.WaitForExit(60000))
+            Assert.True(Esperar(Function() File.Exists(Instalacion & "Temp/programas.log")))
+            Assert.StartsWith("AccessDatabaseEngine_2010_x86.exe /passive", File.ReadAllText(Instalacion & "Temp/programas.log"))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    Private Shared Function LineaDeOrden(Id As Integer) As String
+        Try
+            Return File.ReadAllText("/proc/" & Id & "/cmdline").Replace(vbNullChar, " ")
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    Private Shared Function LineasDeOrden() As IEnumerable(Of String)
+        Return Process.GetProcesses().Select(Function(x) LineaDeOrden(x.Id))
+    End Function
+End Class

@@ -795,7 +795,7 @@ Public Class Form_Actualizar
 
     ''' <summary>
     ''' Only the first process with this name is examined, and it counts as in use only when its
-    ''' folder, with trailing backslash, equals RutaAplicacion exactly. Reading MainModule can
+    ''' folder, with trailing path separator, equals RutaAplicacion exactly. Reading MainModule can
     ''' throw, for example across 32/64-bit, so the caller catches errors.
     ''' </summary>
     Private Function fnc_AplicacionEnUso(RutaAplicacion As String) As Boolean
@@ -806,7 +806,7 @@ Public Class Form_Actualizar
             Dim pp As String
 
             pp = ProcessName(0).MainModule.FileName.ToString
-            pp = pp.Substring(0, pp.LastIndexOf("\") + 1)
+            pp = pp.Substring(0, pp.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             If RutaAplicacion = pp Then
                 Return True
             End If

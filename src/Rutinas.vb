@@ -4,9 +4,9 @@ Module Rutinas
     ''' </summary>
     Public Function fnc_TipoAplicacion() As String
         Dim V_TipoAplicacion As String = ""
-        ' Only the file name after the last backslash is checked, so folder names never affect the
+        ' Only the file name after the last path separator is checked, so folder names never affect the
         ' match. Split always returns at least one element, so the index is never negative.
-        Dim RutaAplicacion() As String = Application.ExecutablePath.ToString().Split("\"c)
+        Dim RutaAplicacion() As String = Application.ExecutablePath.ToString().Split(IO.Path.DirectorySeparatorChar)
         Dim TipoAplicacion As String = RutaAplicacion(RutaAplicacion.Count() - 1)
 
         ' The checks are case-insensitive substring tests, taken in this order, and the first

@@ -95,19 +95,50 @@ Public Class AsistenteTests
     End Sub
 
     <Fact>
+    Public Sub ProductoEnUsoAvisaYCancelarTermina()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        RegistrarProducto(CONTASOL, Instalacion)
+        File.Copy("/bin/sleep", Instalacion & "SuiteWELTEVAN")
+        Dim EnUso = Process.Start(Instalacion & "SuiteWELTEVAN", "60")
+        Dim P = Lanzar(Exe, "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Actualizar >")
+            ' "Algunas de nuestras aplicaciones se encuentran actualmente en uso.": the product's
+            ' name as its title, OK and Cancel.
+            Assert.True(Aparece("CONTASOL"))
+            Assert.True(Aparece("OK"))
+            Pulsar("Cancel")
+            Assert.True(P.WaitForExit(20000))
+            Assert.False(Directory.Exists(Instalacion & "Temp"))
+        Finally
+            Terminar(P)
+            Terminar(EnUso)
+            QuitarProducto(CONTASOL)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProductoFusionadoYaInstaladoSoloAvisaYCierra()
         Dim Instalacion As String = Nothing
         Dim Exe = Preparar(Instalacion)
         RegistrarProducto(CONTASOL, Instalacion)
-        Dim P = Lanzar(Exe, "ESTIMASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        ' The page opens in the browser's stand-in, which the shell can't reach here.
+        Dim Navegador = Path.GetFullPath(Path.Combine(Salida, "../../../../../stubs/navegador"))
+        Dim Registro = Path.Combine(Navegador, "programas.log")
+        File.Delete(Registro)
+        Dim P = Lanzar(Exe, "ESTIMASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion, RutaExtra:=Navegador)
         Try
             Assert.True(Aparece("ESTIMASOL AHORA ES CONTASOL"))
-            Assert.True(Aparece("Necesito más información"))
+            Pulsar("Necesito más información")
+            Assert.True(Esperar(Function() File.Exists(Registro) AndAlso File.ReadAllText(Registro).Contains("IExplore https://updates.example/actualizar/estimasol/")))
+            Assert.False(P.HasExited)
             Pulsar("Cerrar")
             Assert.True(P.WaitForExit(20000))
         Finally
             Terminar(P)
             QuitarProducto(CONTASOL)
+            File.Delete(Registro)
         End Try
     End Sub
 
@@ -127,26 +158,28 @@ Public Class AsistenteTests
 
     <Fact>
     Public Sub SinArgumentosRelanzaLaCopiaDesdeLaInstalacion()
-        Dim Instalacion As String = Nothing
-        Dim Exe = Preparar(Instalacion)
-        File.Move(Exe, Path.Combine(Path.GetDirectoryName(Exe), "CONTASOL_Actualizar.exe"))
-        Exe = Path.Combine(Path.GetDirectoryName(Exe), "CONTASOL_Actualizar.exe")
+        Const NOMINASOL As String = "{CBF8DDA1-5456-4B76-9BA9-CCC346A3C6D8}"
+        Dim Instalacion = CarpetaNueva()
         CopiarActualizador(Instalacion)
+        ' The exe's folder names another product: only the exe's own name counts.
+        Dim Carpeta = CarpetaNueva() & "CONTASOL/"
+        Directory.CreateDirectory(Carpeta)
+        Dim Exe = CopiarActualizador(Carpeta, "NOMINASOL_Actualizar.exe")
         Dim Actual = CarpetaNueva()
-        File.WriteAllText(Actual & If(Environment.Is64BitOperatingSystem, "contasol202564xrevision.xml", "contasol2025revision.xml"),
+        File.WriteAllText(Actual & If(Environment.Is64BitOperatingSystem, "nominasol202564xrevision.xml", "nominasol2025revision.xml"),
                           "<Revisiones><Descarga><Version>2024</Version><Revision>0.9</Revision></Descarga>" &
                           "<Descarga><Version>2025</Version><Revision>0.5</Revision></Descarga></Revisiones>")
-        RegistrarProducto(CONTASOL, Instalacion)
+        RegistrarProducto(NOMINASOL, Instalacion)
         Dim P = Lanzar(Exe, "", Actual)
         Try
             Assert.True(P.WaitForExit(30000))
             Assert.True(File.Exists(Instalacion & "alnoMex_Update.exe"))
-            Assert.True(Aparece("CONTASOL actualización - Asistente de actualización"))
-            Dim Campos = "CONTASOL|" & If(Environment.Is64BitOperatingSystem, "1", "0") & "|0|2024|1|0.0|2025|0|0.5|" & Instalacion
+            Assert.True(Aparece("NOMINASOL actualización - Asistente de actualización"))
+            Dim Campos = "NOMINASOL|" & If(Environment.Is64BitOperatingSystem, "1", "0") & "|0|2024|1|0.0|2025|0|0.5|" & Instalacion
             Assert.Contains(Campos, LineasDeOrden().Single(Function(l) l.Contains("alnoMex_Update.exe")))
         Finally
             Terminar(P)
-            QuitarProducto(CONTASOL)
+            QuitarProducto(NOMINASOL)
             For Each Copia In Process.GetProcesses().Where(Function(x) LineaDeOrden(x.Id).Contains(Instalacion & "alnoMex_Update.exe"))
                 Terminar(Copia)
             Next

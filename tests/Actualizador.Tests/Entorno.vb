@@ -57,11 +57,12 @@ Module Entorno
         Return Path.Combine(Carpeta, Nombre)
     End Function
 
-    ''' <summary>Starts an exe under Mono as the README does, with the fields as one argument.</summary>
-    Function Lanzar(Exe As String, Campos As String, Optional Directorio As String = Nothing) As Process
+    ''' <summary>Starts an exe under Mono as the README does, with the fields as one argument, and RutaExtra first on PATH.</summary>
+    Function Lanzar(Exe As String, Campos As String, Optional Directorio As String = Nothing, Optional RutaExtra As String = Nothing) As Process
         Dim Info As New ProcessStartInfo("mono", """" & Exe & """" & If(Campos = "", "", " """ & Campos & """")) With {
             .UseShellExecute = False, .WorkingDirectory = If(Directorio, Path.GetDirectoryName(Exe))}
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
+        If RutaExtra IsNot Nothing Then Info.EnvironmentVariables("PATH") = RutaExtra & ":" & Info.EnvironmentVariables("PATH")
         Return Process.Start(Info)
     End Function
 

@@ -34,6 +34,7 @@ Public Class Clase_Actualizar
 
     Dim IniciaDescarga As Boolean = False
     Dim Siguiente As Boolean = False
+    Dim ErrorDescarga As Exception = Nothing
 
 #End Region
 
@@ -76,7 +77,11 @@ Public Class Clase_Actualizar
 
 #Region "Background"
     Private Sub BackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        ResultadoBackGround = e.Result
+        If e.Error IsNot Nothing Then
+            Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & e.Error.ToString & vbCrLf)
+        Else
+            ResultadoBackGround = e.Result
+        End If
     End Sub
     Private Sub BackgroundWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
     End Sub
@@ -249,9 +254,13 @@ Public Class Clase_Actualizar
                 Descarga.DownloadFileAsync(New Uri("https://descargas.example/incrementales/" & Fichero), RutaTmp & Fichero)
                 Do
                     Application.DoEvents()
-                Loop While Descarga.IsBusy
+                Loop Until Siguiente
+                Descarga.Dispose()
+                If ErrorDescarga IsNot Nothing Then Throw ErrorDescarga
             Next
         Catch ex As Exception
+            'Sin todos los ficheros no se aplica ninguno:
+            ListaFicheros.Clear()
             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & ex.ToString & vbCrLf)
             MsgBox("Error: " & ex.Message)
         End Try
@@ -265,7 +274,8 @@ Public Class Clase_Actualizar
         RaiseEvent prgEstado(False, CInt(e.BytesReceived))
     End Sub
 
-    Private Sub prc_DescargaCompletada()
+    Private Sub prc_DescargaCompletada(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        ErrorDescarga = e.Error
         Siguiente = True
     End Sub
 
@@ -290,9 +300,8 @@ Public Class Clase_Actualizar
     End Sub
 
     Private Sub prc_DescomprimeZIP(NombreFichero As String, RutaTemporal As String, indice As Integer)
+        Dim c1z As New C1ZipFile
         Try
-            Dim c1z As New C1ZipFile
-
             c1z.Open(NombreFichero)
             RaiseEvent prgEstado(True, c1z.Entries.Count - 1)
 
@@ -314,7 +323,7 @@ Public Class Clase_Actualizar
                 Catch ex As Exception
                     If Not ex.ToString.ToLower.Contains("read-only") Then
                         For Each fich In listaFicherosRenonbrados
-                            My.Computer.FileSystem.RenameFile(RutaTemporal & fich, fich.Substring(0, fich.Length - 4))
+                            File.Move(RutaTemporal & fich, RutaTemporal & fich.Substring(0, fich.Length - 4))
                         Next
                         Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje al renombrar: " & ex.ToString & vbCrLf)
                         Throw ex
@@ -354,6 +363,11 @@ Public Class Clase_Actualizar
                             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Fichero: " & ZipEntry.FileName & vbCrLf)
                             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & ex.ToString & vbCrLf)
                             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "---------------------------" & vbCrLf)
+                            'Recuperamos el original renombrado a .bak:
+                            If File.Exists(RutaTemporal & ZipEntry.FileName & ".bak") Then
+                                File.Delete(RutaTemporal & ZipEntry.FileName)
+                                File.Move(RutaTemporal & ZipEntry.FileName & ".bak", RutaTemporal & ZipEntry.FileName)
+                            End If
                         End If
                     End Try
                 End If
@@ -380,6 +394,7 @@ Public Class Clase_Actualizar
             'Importante dejar un tiempo de espera para evitar cruces de datos:
             Threading.Thread.Sleep(500)
         Catch ex As Exception
+            c1z.Close()
             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & ex.ToString & vbCrLf)
             MsgBox("Se ha producido un problema al actualizar. Revisa que la aplicación esta cerrada totalmente y vuelve a intentarlo.")
         End Try

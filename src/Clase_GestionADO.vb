@@ -67,6 +67,7 @@ Public Class Clase_GestionADO
             Res = ""
         Else
             Res = rkApp.GetValue("")
+            rkApp.Close()
         End If
 
         If Res = "" Then
@@ -124,7 +125,12 @@ Public Class Clase_GestionADO
             Proceso.StartInfo.UseShellExecute = True
             Proceso.StartInfo.Verb = "runas"
 
-            Dim Th As Thread = New Thread(Sub() Proceso.Start())
+            Dim Th As Thread = New Thread(Sub()
+                                              Try
+                                                  Proceso.Start()
+                                              Catch ex As Exception
+                                              End Try
+                                          End Sub)
             Th.Start()
 
         Catch ex As Exception

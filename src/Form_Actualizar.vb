@@ -265,6 +265,7 @@ Public Class Form_Actualizar
     ''' form.
     ''' </summary>
     Private Sub Form_Actualizar_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If V_MiClase Is Nothing Then Exit Sub
         RemoveHandler V_MiClase.lblEstado, AddressOf lblEstado
         RemoveHandler V_MiClase.prgEstado, AddressOf prgEstado
         RemoveHandler V_MiClase.btnFinalizar, AddressOf btnFinalizar
@@ -794,23 +795,26 @@ Public Class Form_Actualizar
     End Sub
 
     ''' <summary>
-    ''' Only the first process with this name is examined, and it counts as in use only when its
-    ''' folder, with trailing path separator, equals RutaAplicacion exactly. Reading MainModule can
+    ''' The suite and the product's own executable are looked for. Only the first process with each
+    ''' name is examined, and it counts as in use only when its folder, with trailing path
+    ''' separator, equals RutaAplicacion exactly. Reading MainModule can
     ''' throw, for example across 32/64-bit, so the caller catches errors.
     ''' </summary>
     Private Function fnc_AplicacionEnUso(RutaAplicacion As String) As Boolean
         Dim ProcessName() As Process
-        ProcessName = Process.GetProcessesByName("SuiteWELTEVAN")
+        For Each Nombre In {"SuiteWELTEVAN", V_Aplicacion}
+            ProcessName = Process.GetProcessesByName(Nombre)
 
-        If ProcessName.Count > 0 Then
-            Dim pp As String
+            If ProcessName.Count > 0 Then
+                Dim pp As String
 
-            pp = ProcessName(0).MainModule.FileName.ToString
-            pp = pp.Substring(0, pp.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
-            If RutaAplicacion = pp Then
-                Return True
+                pp = ProcessName(0).MainModule.FileName.ToString
+                pp = pp.Substring(0, pp.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
+                If RutaAplicacion = pp Then
+                    Return True
+                End If
             End If
-        End If
+        Next
 
         Return False
     End Function
@@ -952,8 +956,10 @@ Public Class Form_Actualizar
         ' The two labels above are hidden in the designer, so their text is drawn here onto the
         ' banner image instead. Their Left and Top are relative to pan_PRO0, and picPRO sits at
         ' 0,0 in that same panel, so the coordinates line up without any offset.
-        dc.DrawString(lbl_PRO0_0.Text, lbl_PRO0_0.Font, New SolidBrush(lbl_PRO0_0.ForeColor), New Drawing.PointF(lbl_PRO0_0.Left, lbl_PRO0_0.Top))
-        dc.DrawString(lbl_PRO0_1.Text, lbl_PRO0_1.Font, New SolidBrush(lbl_PRO0_1.ForeColor), New Drawing.PointF(lbl_PRO0_1.Left, lbl_PRO0_1.Top))
+        Using Pincel0 As New SolidBrush(lbl_PRO0_0.ForeColor), Pincel1 As New SolidBrush(lbl_PRO0_1.ForeColor)
+            dc.DrawString(lbl_PRO0_0.Text, lbl_PRO0_0.Font, Pincel0, New Drawing.PointF(lbl_PRO0_0.Left, lbl_PRO0_0.Top))
+            dc.DrawString(lbl_PRO0_1.Text, lbl_PRO0_1.Font, Pincel1, New Drawing.PointF(lbl_PRO0_1.Left, lbl_PRO0_1.Top))
+        End Using
 
     End Sub
 End Class

@@ -19,7 +19,7 @@ Public Class C1ZipFile
     End Property
 
     Public Sub Close()
-        Archivo.Dispose()
+        If Archivo IsNot Nothing Then Archivo.Dispose()
     End Sub
 End Class
 

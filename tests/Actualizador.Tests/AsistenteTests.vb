@@ -76,6 +76,29 @@ Public Class AsistenteTests
     End Sub
 
     <Fact>
+    Public Sub UnPaqueteQueNoSeDescargaLoDiceYNoSeAplicaNinguno()
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
+        Paquetes.Servir()
+        Dim Falta = Path.Combine(Servidas, "incrementales", "CONTASOL_20250_0.2.zip")
+        File.Delete(Falta)
+        File.WriteAllText(Instalacion & "a.txt", "vieja")
+        Dim P = Lanzar(Exe, "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Actualizar >")
+            ' "Error: The remote server returned an error: (404) File not found."
+            Assert.True(Aparece("Actualizador", 60))
+            Pulsar("OK")
+            Assert.True(Aparece("CONTASOL Finalizado - Asistente de instalación", 60))
+            Assert.Equal("vieja", File.ReadAllText(Instalacion & "a.txt"))
+            Assert.Empty(Directory.GetFiles(Instalacion, "r0.*"))
+        Finally
+            Terminar(P)
+            Paquetes.Servir()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FinalizarSinElEjecutableLoDice()
         Dim Instalacion As String = Nothing
         Dim Exe = Preparar(Instalacion)
@@ -94,13 +117,16 @@ Public Class AsistenteTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub ProductoEnUsoAvisaYCancelarTermina()
+    ''' <summary>The suite or the product's own executable runs from the install folder.</summary>
+    <Theory>
+    <InlineData("SuiteWELTEVAN")>
+    <InlineData("ContaSOL")>
+    Public Sub ProductoEnUsoAvisaYCancelarTermina(Programa As String)
         Dim Instalacion As String = Nothing
         Dim Exe = Preparar(Instalacion)
         RegistrarProducto(CONTASOL, Instalacion)
-        File.Copy("/bin/sleep", Instalacion & "SuiteWELTEVAN")
-        Dim EnUso = Process.Start(Instalacion & "SuiteWELTEVAN", "60")
+        File.Copy("/bin/sleep", Instalacion & Programa)
+        Dim EnUso = Process.Start(Instalacion & Programa, "60")
         Dim P = Lanzar(Exe, "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
         Try
             Pulsar("Actualizar >")

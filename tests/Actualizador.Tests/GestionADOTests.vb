@@ -59,6 +59,23 @@ Public Class GestionADOTests
     End Sub
 
     <Fact>
+    Public Sub UnInstaladorQueNoArrancaNoTerminaLaActualizacion()
+        Dim Instalacion = CarpetaNueva()
+        File.Copy(Path.Combine(Salida, "C1.C1Zip.4.dll"), Instalacion & "C1.C1Zip.4.dll")
+        Directory.CreateDirectory(Instalacion & "Temp")
+        File.WriteAllText(Instalacion & "Temp/AccessDatabaseEngine_2010_x86.exe", "dañado")
+        Paquetes.Servir()
+        Dim P = Lanzar(CopiarActualizador(CarpetaNueva()), "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Try
+            Pulsar("Actualizar >")
+            Assert.True(Aparece("CONTASOL Finalizado - Asistente de instalación", 120))
+            Assert.Equal("0.5", File.ReadAllText(Instalacion & "a.txt"))
+        Finally
+            Terminar(P)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SinElInstaladorEnElServidorNoFallaNiIniciaNada()
         Dim Servido = Path.Combine(Servidas, "revisiones", "AccessDatabaseEngine_2010_x86.exe")
         File.Move(Servido, Servido & ".aparte")

@@ -98,6 +98,59 @@ Public Class ProcesoTests
     End Sub
 
     <Fact>
+    Public Sub UnaEntradaDanadaDejaElOriginalEnSuSitio()
+        Dim Instalacion = CarpetaNueva()
+        Directory.CreateDirectory(Instalacion & "sub")
+        File.WriteAllText(Instalacion & "sub/b.txt", "vieja")
+        Dim Zip = CarpetaNueva() & "p.zip"
+        CrearZip(Zip, "a.txt", "nueva", "sub/b.txt", New String("b"c, 50))
+        ' The deflate data of sub/b.txt starts with a reserved block type, so it can't be read.
+        Dim Bytes = File.ReadAllBytes(Zip)
+        Dim Entrada = Text.Encoding.ASCII.GetString(Bytes).IndexOf("sub/b.txt")
+        Bytes(Entrada + 9 + BitConverter.ToUInt16(Bytes, Entrada - 2)) = &HFF
+        File.WriteAllBytes(Zip, Bytes)
+        Dim Clase As New Clase_Actualizar()
+        Poner(Clase, "V_RutaAplicacion", Instalacion)
+
+        Llamar(Clase, "prc_DescomprimeZIP", Zip, Instalacion, 1)
+
+        Assert.Equal("nueva", File.ReadAllText(Instalacion & "a.txt"))
+        Assert.Equal("vieja", File.ReadAllText(Instalacion & "sub/b.txt"))
+        Assert.Empty(Directory.GetFiles(Instalacion, "*.bak", SearchOption.AllDirectories))
+    End Sub
+
+    <Fact>
+    Public Sub SiUnRenombradoFallaVuelvenLosNombresDeSubcarpetas()
+        Dim Instalacion = CarpetaNueva()
+        Directory.CreateDirectory(Instalacion & "sub/b.txt.bak")
+        File.WriteAllText(Instalacion & "sub/a.txt", "vieja")
+        File.WriteAllText(Instalacion & "sub/b.txt", "vieja")
+        Dim Zip = CarpetaNueva() & "p.zip"
+        CrearZip(Zip, "sub/a.txt", "nueva", "sub/b.txt", "nueva")
+        Dim Clase As New Clase_Actualizar()
+        Poner(Clase, "V_RutaAplicacion", Instalacion)
+        Dim Aviso = Task.Run(Sub() Pulsar("OK"))
+
+        Llamar(Clase, "prc_DescomprimeZIP", Zip, Instalacion, 1)
+
+        Aviso.Wait()
+        Assert.Equal("vieja", File.ReadAllText(Instalacion & "sub/a.txt"))
+        Assert.False(File.Exists(Instalacion & "sub/a.txt.bak"))
+        Assert.Contains("Mensaje al renombrar", File.ReadAllText(Instalacion & "Traza.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub UnFalloDelProcesoQuedaEnLaTrazaSinRomperElAsistente()
+        Dim Instalacion = CarpetaNueva()
+        File.WriteAllText(Instalacion & "Temp", "")
+        Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext())
+
+        Call New Clase_Actualizar().prc_LanzarProcesoBackground("CONTASOL", 0, 0, "2024", 1, "0.0", "2025", 0, "0.5", Instalacion)
+
+        Assert.Contains("Mensaje: System.IO.IOException", File.ReadAllText(Instalacion & "Traza.txt"))
+    End Sub
+
+    <Fact>
     Public Sub RutaDeInstalacionDelProductoRegistrado()
         RegistrarProducto("{1D100E38-FA60-4729-9F7D-4F1F5644DC9D}", "/opt/factusol/")
         Try

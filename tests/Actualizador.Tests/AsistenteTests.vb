@@ -4,13 +4,6 @@ Imports System.Diagnostics
 Public Class AsistenteTests
     Private Const CONTASOL As String = "{85C468DA-F5E3-46A5-9B33-115FE49F0317}"
 
-    ''' <summary>An install folder holding C1.C1Zip.4.dll, and the updater copied to a folder of its own.</summary>
-    Private Function Preparar(ByRef Instalacion As String) As String
-        Instalacion = CarpetaNueva()
-        File.Copy(Path.Combine(Salida, "C1.C1Zip.4.dll"), Instalacion & "C1.C1Zip.4.dll")
-        Return CopiarActualizador(CarpetaNueva())
-    End Function
-
     <Fact>
     Public Sub InicioConfiguraElAsistenteParaElProducto()
         Dim Instalacion As String = Nothing

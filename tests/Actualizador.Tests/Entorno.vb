@@ -57,6 +57,13 @@ Module Entorno
         Return Path.Combine(Carpeta, Nombre)
     End Function
 
+    ''' <summary>An install folder holding C1.C1Zip.4.dll, and the updater copied to a folder of its own.</summary>
+    Function Preparar(ByRef Instalacion As String) As String
+        Instalacion = CarpetaNueva()
+        File.Copy(Path.Combine(Salida, "C1.C1Zip.4.dll"), Instalacion & "C1.C1Zip.4.dll")
+        Return CopiarActualizador(CarpetaNueva())
+    End Function
+
     ''' <summary>Starts an exe under Mono as the README does, with the fields as one argument, and RutaExtra first on PATH.</summary>
     Function Lanzar(Exe As String, Campos As String, Optional Directorio As String = Nothing, Optional RutaExtra As String = Nothing) As Process
         Dim Info As New ProcessStartInfo("mono", """" & Exe & """" & If(Campos = "", "", " """ & Campos & """")) With {

@@ -60,12 +60,12 @@ Public Class GestionADOTests
 
     <Fact>
     Public Sub UnInstaladorQueNoArrancaNoTerminaLaActualizacion()
-        Dim Instalacion = CarpetaNueva()
-        File.Copy(Path.Combine(Salida, "C1.C1Zip.4.dll"), Instalacion & "C1.C1Zip.4.dll")
+        Dim Instalacion As String = Nothing
+        Dim Exe = Preparar(Instalacion)
         Directory.CreateDirectory(Instalacion & "Temp")
         File.WriteAllText(Instalacion & "Temp/AccessDatabaseEngine_2010_x86.exe", "dañado")
         Paquetes.Servir()
-        Dim P = Lanzar(CopiarActualizador(CarpetaNueva()), "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
+        Dim P = Lanzar(Exe, "CONTASOL|0|0|2024|1|0.0|2025|0|0.5|" & Instalacion)
         Try
             Pulsar("Actualizar >")
             Assert.True(Aparece("CONTASOL Finalizado - Asistente de instalación", 120))

@@ -39,14 +39,14 @@ Public Class Clase_Actualizar
 #End Region
 
 #Region "Procesos Publicos"
-    Public Sub prc_LanzarProcesoBackground(Aplicacion As String, Es64 As Integer, Es360 As Integer, VersionaActual As String, EsEVActual As Integer,
+    Public Sub prc_LanzarProcesoBackground(Aplicacion As String, Es64 As Integer, Es360 As Integer, VersionActual As String, EsEVActual As Integer,
                                            RevisionActual As String, VersionDestino As String, EsEVDestino As Integer, RevisionDestino As String,
                                            RutaAplicacion As String)
 
         V_Aplicacion = Aplicacion
         V_Es64 = Es64
         V_Es360 = Es360
-        V_VersionActual = VersionaActual
+        V_VersionActual = VersionActual
         V_EsEVActual = EsEVActual
         V_RevisionActual = RevisionActual
         If EsEVDestino = 1 And VersionDestino = "2025" And RevisionDestino = "2.0" Then
@@ -126,16 +126,15 @@ Public Class Clase_Actualizar
                 If NumActual <> 0 And NumDestino <> 0 Then
 
                     RaiseEvent lblEstado("Revisando ficheros...")
-                    Dim LstFicherosDesacargar = fnc_RevisarFicheros(ficheros, NumActual, NumDestino, EsEV)
+                    Dim LstFicherosDescargar = fnc_RevisarFicheros(ficheros, NumActual, NumDestino, EsEV)
                     RaiseEvent lblEstado("Descargando ficheros...")
-                    prc_DescargaActualizacion(V_RutaAplicacion & "Temp\", LstFicherosDesacargar)
+                    prc_DescargaActualizacion(V_RutaAplicacion & "Temp\", LstFicherosDescargar)
                     RaiseEvent lblEstado("Aplicando los cambios necesarios...")
-                    prc_AplicarActualizacion(V_RutaAplicacion & "Temp\", LstFicherosDesacargar)
+                    prc_AplicarActualizacion(V_RutaAplicacion & "Temp\", LstFicherosDescargar)
                     Try
                         'Para poder meterlo en el registro de windows (admin)
                         Using ProcesoEnlaces As New Process()
-                            Dim AppRuta As String = System.Windows.Forms.Application.ExecutablePath
-                            AppRuta = System.IO.Path.GetDirectoryName(AppRuta)
+                            Dim AppRuta As String = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
 
                             ProcesoEnlaces.StartInfo.FileName = V_RutaAplicacion + "\Actualizador_enlaces.exe"
                             ProcesoEnlaces.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -156,9 +155,9 @@ Public Class Clase_Actualizar
         RaiseEvent btnFinalizar()
     End Sub
 
-    Private Function fnc_ObtenerNumeroVersion(Version As String, RevisionActual As String)
+    Private Function fnc_ObtenerNumeroVersion(Version As String, Revision As String)
         Try
-            Dim Partes As String() = Split(RevisionActual, ".")
+            Dim Partes As String() = Split(Revision, ".")
             Dim Parte1 As String = Format(CInt(Partes(0)), "00")
             Dim Parte2 As String = Format(CInt(Partes(1)), "00")
             Return CInt(Version & Parte1 & Parte2)
@@ -240,7 +239,7 @@ Public Class Clase_Actualizar
             For Each Fichero In ListaFicheros
                 RaiseEvent lblEstado("Descargando ficheros (" & Contador & " de " & ListaFicheros.Count & ")...")
                 Contador = Contador + 1
-                ServicePointManager.SecurityProtocol = CType(3072, SecurityProtocolType)
+                ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
                 Dim Descarga As New System.Net.WebClient()
                 'Nos aseguramos de que descargue la última versión:
                 Descarga.CachePolicy = New System.Net.Cache.HttpRequestCachePolicy(System.Net.Cache.HttpRequestCacheLevel.NoCacheNoStore)
@@ -299,7 +298,7 @@ Public Class Clase_Actualizar
         End Try
     End Sub
 
-    Private Sub prc_DescomprimeZIP(NombreFichero As String, RutaTemporal As String, indice As Integer)
+    Private Sub prc_DescomprimeZIP(NombreFichero As String, RutaDestino As String, indice As Integer)
         Dim c1z As New C1ZipFile
         Try
             c1z.Open(NombreFichero)
@@ -308,22 +307,22 @@ Public Class Clase_Actualizar
             Dim Cont As Integer = 0
 
             If indice = 1 Then
-                Dim listaFicherosRenonbrados As New List(Of String)
+                Dim listaFicherosRenombrados As New List(Of String)
                 Try
                     For Each ZipEntry As C1ZipEntry In c1z.Entries
-                        If Not fnc_EntradaDentroDeRuta(RutaTemporal, ZipEntry.FileName) Then Continue For
-                        If File.Exists(RutaTemporal & ZipEntry.FileName & ".bak") Then
-                            File.Delete(RutaTemporal & ZipEntry.FileName & ".bak")
+                        If Not fnc_EntradaDentroDeRuta(RutaDestino, ZipEntry.FileName) Then Continue For
+                        If File.Exists(RutaDestino & ZipEntry.FileName & ".bak") Then
+                            File.Delete(RutaDestino & ZipEntry.FileName & ".bak")
                         End If
-                        If File.Exists(RutaTemporal & ZipEntry.FileName) Then
-                            File.Move(RutaTemporal & ZipEntry.FileName, RutaTemporal & ZipEntry.FileName & ".bak")
-                            listaFicherosRenonbrados.Add(ZipEntry.FileName & ".bak")
+                        If File.Exists(RutaDestino & ZipEntry.FileName) Then
+                            File.Move(RutaDestino & ZipEntry.FileName, RutaDestino & ZipEntry.FileName & ".bak")
+                            listaFicherosRenombrados.Add(ZipEntry.FileName & ".bak")
                         End If
                     Next
                 Catch ex As Exception
                     If Not ex.ToString.ToLower.Contains("read-only") Then
-                        For Each fich In listaFicherosRenonbrados
-                            File.Move(RutaTemporal & fich, RutaTemporal & fich.Substring(0, fich.Length - 4))
+                        For Each fich In listaFicherosRenombrados
+                            File.Move(RutaDestino & fich, RutaDestino & fich.Substring(0, fich.Length - 4))
                         Next
                         Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje al renombrar: " & ex.ToString & vbCrLf)
                         Throw ex
@@ -334,26 +333,26 @@ Public Class Clase_Actualizar
 
             For Each ZipEntry As C1ZipEntry In c1z.Entries
                 Cont = Cont + 1
-                If Not fnc_EntradaDentroDeRuta(RutaTemporal, ZipEntry.FileName) Then
+                If Not fnc_EntradaDentroDeRuta(RutaDestino, ZipEntry.FileName) Then
                     Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Fichero omitido: " & ZipEntry.FileName & vbCrLf)
-                ElseIf Right(ZipEntry.FileName.ToString, 1) = "/" Then
-                    If Not Directory.Exists(RutaTemporal & ZipEntry.FileName.Replace("/", "\")) Then
-                        Directory.CreateDirectory(RutaTemporal & ZipEntry.FileName.Replace("/", "\"))
+                ElseIf Right(ZipEntry.FileName, 1) = "/" Then
+                    If Not Directory.Exists(RutaDestino & ZipEntry.FileName.Replace("/", "\")) Then
+                        Directory.CreateDirectory(RutaDestino & ZipEntry.FileName.Replace("/", "\"))
                     End If
                 Else
                     Try
-                        If Not Directory.Exists(RutaTemporal & Left(ZipEntry.FileName, ZipEntry.FileName.LastIndexOf("/")).Replace("/", "\")) Then
-                            Directory.CreateDirectory(RutaTemporal & Left(ZipEntry.FileName, ZipEntry.FileName.LastIndexOf("/")).Replace("/", "\"))
+                        If Not Directory.Exists(RutaDestino & Left(ZipEntry.FileName, ZipEntry.FileName.LastIndexOf("/")).Replace("/", "\")) Then
+                            Directory.CreateDirectory(RutaDestino & Left(ZipEntry.FileName, ZipEntry.FileName.LastIndexOf("/")).Replace("/", "\"))
                         End If
                     Catch ex As Exception
                     End Try
                     Try
-                        ZipEntry.Extract(RutaTemporal & ZipEntry.FileName)
+                        ZipEntry.Extract(RutaDestino & ZipEntry.FileName)
                     Catch ex As Exception
                         If ex.ToString.ToLower.Contains("read-only") Then
                             Try
-                                prc_CambiaAtributos(RutaTemporal & ZipEntry.FileName)
-                                ZipEntry.Extract(RutaTemporal & ZipEntry.FileName)
+                                prc_CambiaAtributos(RutaDestino & ZipEntry.FileName)
+                                ZipEntry.Extract(RutaDestino & ZipEntry.FileName)
                             Catch ex2 As Exception
                                 Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Fichero: " & ZipEntry.FileName & vbCrLf)
                                 Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & ex2.ToString & vbCrLf)
@@ -364,9 +363,9 @@ Public Class Clase_Actualizar
                             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Mensaje: " & ex.ToString & vbCrLf)
                             Rutinas.prc_EscribirTraza(V_RutaAplicacion, "---------------------------" & vbCrLf)
                             'Recuperamos el original renombrado a .bak:
-                            If File.Exists(RutaTemporal & ZipEntry.FileName & ".bak") Then
-                                File.Delete(RutaTemporal & ZipEntry.FileName)
-                                File.Move(RutaTemporal & ZipEntry.FileName & ".bak", RutaTemporal & ZipEntry.FileName)
+                            If File.Exists(RutaDestino & ZipEntry.FileName & ".bak") Then
+                                File.Delete(RutaDestino & ZipEntry.FileName)
+                                File.Move(RutaDestino & ZipEntry.FileName & ".bak", RutaDestino & ZipEntry.FileName)
                             End If
                         End If
                     End Try
@@ -377,10 +376,10 @@ Public Class Clase_Actualizar
             'Eliminamos los ficheros .bak
             If indice = 1 Then
                 For Each ZipEntry As C1ZipEntry In c1z.Entries
-                    If Not fnc_EntradaDentroDeRuta(RutaTemporal, ZipEntry.FileName) Then Continue For
+                    If Not fnc_EntradaDentroDeRuta(RutaDestino, ZipEntry.FileName) Then Continue For
                     Try
-                        If File.Exists(RutaTemporal & ZipEntry.FileName & ".bak") Then
-                            File.Delete(RutaTemporal & ZipEntry.FileName & ".bak")
+                        If File.Exists(RutaDestino & ZipEntry.FileName & ".bak") Then
+                            File.Delete(RutaDestino & ZipEntry.FileName & ".bak")
                         End If
                     Catch ex As Exception
                         Rutinas.prc_EscribirTraza(V_RutaAplicacion, "Fichero: " & ZipEntry.FileName & vbCrLf)
@@ -429,11 +428,11 @@ Public Class Clase_Actualizar
     Private Function fnc_ListaFicherosFTP(Aplicacion As String) As List(Of String)
         Select Case Aplicacion
             Case "CONTASOL", "ESTIMASOL"
-                Return VariablesGenerales.FicherosDisponibles.Select(Function(f) f).Where(Function(f) f.StartsWith("CONTASOL") Or f.StartsWith("ESTIMASOL")).ToList
+                Return VariablesGenerales.FicherosDisponibles.Where(Function(f) f.StartsWith("CONTASOL") Or f.StartsWith("ESTIMASOL")).ToList
             Case "FACTUSOL", "GESTORSOL"
-                Return VariablesGenerales.FicherosDisponibles.Select(Function(f) f).Where(Function(f) f.StartsWith("FACTUSOL") Or f.StartsWith("GESTORSOL")).ToList
+                Return VariablesGenerales.FicherosDisponibles.Where(Function(f) f.StartsWith("FACTUSOL") Or f.StartsWith("GESTORSOL")).ToList
             Case Else
-                Return VariablesGenerales.FicherosDisponibles.Select(Function(f) f).Where(Function(f) f.StartsWith(Aplicacion.Replace("_", "").Replace(" ", ""))).ToList
+                Return VariablesGenerales.FicherosDisponibles.Where(Function(f) f.StartsWith(Aplicacion.Replace("_", "").Replace(" ", ""))).ToList
         End Select
 
     End Function

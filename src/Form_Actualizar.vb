@@ -372,12 +372,12 @@ Public Class Form_Actualizar
         ' From 1 it reaches the process page and starts the update; botOK is disabled there, and
         ' btnFinalizar later moves to page 3.
         smtASI.SelectedIndex += 1
-        If smtASI.SelectedIndex = 2 Then
+        If smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.Proceso Then
             prc_RevisarControles(smtASI.SelectedIndex)
             botSAL.Enabled = False
 
             V_MiClase.prc_LanzarProcesoBackground(V_Aplicacion, V_Es64, V_Es360, V_VersionActual, V_EsEVActual, V_RevisionActual, V_VersionDestino, V_EsEVDestino, V_RevisionDestino, V_RutaAplicacion)
-        ElseIf smtASI.SelectedIndex = 3 Then
+        ElseIf smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.Fin Then
             prc_RevisarControles(smtASI.SelectedIndex)
 
         End If
@@ -585,7 +585,7 @@ Public Class Form_Actualizar
         smtASI.Height = panCON.Height + 36
         ' Tab order is 0 merge notice, 1 start, 2 process, 3 finish. Only the two merged-product
         ' cases below move back to 0.
-        smtASI.SelectedIndex = 1
+        smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.Inicio
 
         Dim icoAPP As Icon
         Dim imgConfig1, imgConfig2 As Drawing.Image
@@ -619,7 +619,7 @@ Public Class Form_Actualizar
                     'Estimasol 3.60
                     imgConfig1 = My.Resources.welcome_contasol
                 End If
-                smtASI.SelectedIndex = 0
+                smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.EstimasolOGestorsol
                 picEYG.Image = My.Resources.welcome_estimasol
                 ' Texts and the title use the surviving product's name, while V_Aplicacion keeps
                 ' the merged code for the update itself.
@@ -678,7 +678,7 @@ Public Class Form_Actualizar
                     'Factusol 3.60
                     imgConfig1 = My.Resources.welcome_factusol
                 End If
-                smtASI.SelectedIndex = 0
+                smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.EstimasolOGestorsol
                 picEYG.Image = My.Resources.welcome_gestorsol
                 V_NombreIni = "FACTUSOL"
                 lblINF_EYG_TIT.ForeColor = ColorTranslator.FromHtml("#C7052E")
@@ -864,7 +864,7 @@ Public Class Form_Actualizar
 
         Else
             botSAL.Enabled = True
-            smtASI.SelectedIndex = 3
+            smtASI.SelectedIndex = Clase_Actualizar.ePasoAsistente.Fin
             prc_RevisarControles(smtASI.SelectedIndex)
         End If
 

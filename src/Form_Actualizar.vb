@@ -468,51 +468,51 @@ Public Class Form_Actualizar
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
                     ' ".\" resolves against the current working directory, not the executable's
                     ' folder.
-                    Ruta = ".\contasol202564xrevision.xml"
+                    Ruta = XML_CS_64
                 Else
-                    Ruta = ".\contasol2025revision.xml"
+                    Ruta = XML_CS
                 End If
             Case "ESTIMASOL"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\estimasol202564xrevision.xml"
+                    Ruta = XML_ES_64
                 Else
-                    Ruta = ".\estimasol2025revision.xml"
+                    Ruta = XML_ES
                 End If
             Case "FACTUSOL"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\factusol202564xrevision.xml"
+                    Ruta = XML_FS_64
                 Else
-                    Ruta = ".\factusol2025revision.xml"
+                    Ruta = XML_FS
                 End If
             Case "GESTORSOL"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\gestorsol202564xrevision.xml"
+                    Ruta = XML_GS_64
                 Else
-                    Ruta = ".\gestorsol2025revision.xml"
+                    Ruta = XML_GS
                 End If
             Case "NOMINASOL"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\nominasol202564xrevision.xml"
+                    Ruta = XML_NS_64
                 Else
-                    Ruta = ".\nominasol2025revision.xml"
+                    Ruta = XML_NS
                 End If
             Case "TICTAC_FICHAJE"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\tictacfichaje202564xrevision.xml"
+                    Ruta = XML_PS_64
                 Else
-                    Ruta = ".\tictacfichaje2025revision.xml"
+                    Ruta = XML_PS
                 End If
             Case "TPVSOL"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\tpvsol202564xrevision.xml"
+                    Ruta = XML_TP_64
                 Else
-                    Ruta = ".\tpvsol2025revision.xml"
+                    Ruta = XML_TP
                 End If
             Case "WELTEVAN360"
                 If System.Environment.Is64BitOperatingSystem = True And System.Environment.Is64BitProcess = True Then
-                    Ruta = ".\weltevan360202564xrevision.xml"
+                    Ruta = XML_DS_64
                 Else
-                    Ruta = ".\weltevan3602025revision.xml"
+                    Ruta = XML_DS
                 End If
         End Select
 
@@ -882,21 +882,21 @@ Public Class Form_Actualizar
                 Select Case V_Aplicacion
                     Case "ESTIMASOL"
                         If V_Es360 = 0 Then
-                            If item.ToUpper.Contains("{85C468DA-F5E3-46A5-9B33-115FE49F0317}") Then
+                            If item.ToUpper.Contains(PRODUCT_CODE_CONTASOL) Then
                                 Return True
                             End If
                         ElseIf V_Es360 = 1 Then
-                            If item.ToUpper.Contains("{62DCB543-B52B-431B-A363-59F486F81365}") Then
+                            If item.ToUpper.Contains(PRODUCT_CODE_CONTASOL_360) Then
                                 Return True
                             End If
                         End If
                     Case "GESTORSOL"
                         If V_Es360 = 0 Then
-                            If item.ToUpper.Contains("{1D100E38-FA60-4729-9F7D-4F1F5644DC9D}") Then
+                            If item.ToUpper.Contains(PRODUCT_CODE_FACTUSOL) Then
                                 Return True
                             End If
                         ElseIf V_Es360 = 1 Then
-                            If item.ToUpper.Contains("{7A227804-FC37-4D1F-9AB1-297F4EA6D2A2}") Then
+                            If item.ToUpper.Contains(PRODUCT_CODE_FACTUSOL_360) Then
                                 Return True
                             End If
                         End If

@@ -150,7 +150,7 @@ Public Class Form_Actualizar
 
         ' Without arguments Command is empty, and Split returns one empty element. That is why the
         ' test below also checks for a single empty string.
-        Parametros = Command.ToString.Split("|")
+        Parametros = Command.Split("|")
         Sincronizar = False
         If (Parametros.Count = 0) OrElse (Parametros.Count = 1 AndAlso Parametros(0) = "") Then
             'No tenemos parámetros. Vamos a buscar los datos con el fichero XML
@@ -191,7 +191,7 @@ Public Class Form_Actualizar
         Dim VersionMicroinformatica() As String
         Dim EsVersionValidaWelteVan As Boolean = False
 
-        VersionMicroinformatica = System.Diagnostics.FileVersionInfo.GetVersionInfo(Application.ExecutablePath.ToString()).FileVersion.ToString.Split(".")
+        VersionMicroinformatica = System.Diagnostics.FileVersionInfo.GetVersionInfo(Application.ExecutablePath).FileVersion.Split(".")
         EsVersionValidaWelteVan = True
         If VersionMicroinformatica.Count > 3 Then
             If VersionMicroinformatica(2) < 202 Then EsVersionValidaWelteVan = False
@@ -226,8 +226,8 @@ Public Class Form_Actualizar
             ' This step only runs when the program was started with arguments. It copies the DLL
             ' from the install folder next to this executable, and skips the copy when both paths
             ' are the same file.
-            If V_RutaAplicacion + "C1.C1Zip.4.dll" <> Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll" Then
-                FileCopy(V_RutaAplicacion + "C1.C1Zip.4.dll", Strings.Left(Application.ExecutablePath.ToString(), Application.ExecutablePath.ToString().LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll")
+            If V_RutaAplicacion + "C1.C1Zip.4.dll" <> Strings.Left(Application.ExecutablePath, Application.ExecutablePath.LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll" Then
+                FileCopy(V_RutaAplicacion + "C1.C1Zip.4.dll", Strings.Left(Application.ExecutablePath, Application.ExecutablePath.LastIndexOf(IO.Path.DirectorySeparatorChar)) + IO.Path.DirectorySeparatorChar + "C1.C1Zip.4.dll")
             End If
         End If
         V_MiClase = New Clase_Actualizar()
@@ -409,7 +409,7 @@ Public Class Form_Actualizar
                 End
             End If
 
-            FileCopy(Application.ExecutablePath.ToString, Ruta + "alnoMex_Update.exe")
+            FileCopy(Application.ExecutablePath, Ruta + "alnoMex_Update.exe")
 
             Dim V_VersionNR As String
             Dim V_EsEVNR As Integer
@@ -801,14 +801,14 @@ Public Class Form_Actualizar
     ''' throw, for example across 32/64-bit, so the caller catches errors.
     ''' </summary>
     Private Function fnc_AplicacionEnUso(RutaAplicacion As String) As Boolean
-        Dim ProcessName() As Process
+        Dim Procesos() As Process
         For Each Nombre In {"SuiteWELTEVAN", V_Aplicacion}
-            ProcessName = Process.GetProcessesByName(Nombre)
+            Procesos = Process.GetProcessesByName(Nombre)
 
-            If ProcessName.Count > 0 Then
+            If Procesos.Count > 0 Then
                 Dim pp As String
 
-                pp = ProcessName(0).MainModule.FileName.ToString
+                pp = Procesos(0).MainModule.FileName
                 pp = pp.Substring(0, pp.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                 If RutaAplicacion = pp Then
                     Return True

@@ -34,8 +34,8 @@ Public Class Form_ActualizarInterfazMinimo
 
         ' The application path is joined without a separator, so it must end in "\". The DLL is
         ' copied next to this executable only when the two paths differ as strings.
-        If V_RutaAplicacion & "C1.C1Zip.4.dll" <> Microsoft.VisualBasic.Left(Application.ExecutablePath.ToString, Application.ExecutablePath.ToString.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "C1.C1Zip.4.dll" Then
-            FileCopy(V_RutaAplicacion & "C1.C1Zip.4.dll", Microsoft.VisualBasic.Left(Application.ExecutablePath.ToString, Application.ExecutablePath.ToString.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "C1.C1Zip.4.dll")
+        If V_RutaAplicacion & "C1.C1Zip.4.dll" <> Microsoft.VisualBasic.Left(Application.ExecutablePath, Application.ExecutablePath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "C1.C1Zip.4.dll" Then
+            FileCopy(V_RutaAplicacion & "C1.C1Zip.4.dll", Microsoft.VisualBasic.Left(Application.ExecutablePath, Application.ExecutablePath.LastIndexOf(IO.Path.DirectorySeparatorChar)) & IO.Path.DirectorySeparatorChar & "C1.C1Zip.4.dll")
         End If
 
         'NUEVO OBJETO A TRABAJAR

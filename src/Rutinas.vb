@@ -6,7 +6,7 @@ Module Rutinas
         Dim V_TipoAplicacion As String = ""
         ' Only the file name after the last path separator is checked, so folder names never affect the
         ' match. Split always returns at least one element, so the index is never negative.
-        Dim RutaAplicacion() As String = Application.ExecutablePath.ToString().Split(IO.Path.DirectorySeparatorChar)
+        Dim RutaAplicacion() As String = Application.ExecutablePath.Split(IO.Path.DirectorySeparatorChar)
         Dim TipoAplicacion As String = RutaAplicacion(RutaAplicacion.Count() - 1)
 
         ' The checks are case-insensitive substring tests, taken in this order, and the first
@@ -36,8 +36,8 @@ Module Rutinas
     ''' Aplicacion is not one of the cases below.
     ''' </summary>
     Public Function fnc_ObtenerRutaInstalacion(Aplicacion As String) As String
-        Dim objShell As Object = CreateObject("WindowsInstaller.Installer")
-        Dim Prod As Object = objShell.Products
+        Dim Instalador As Object = CreateObject("WindowsInstaller.Installer")
+        Dim Prod As Object = Instalador.Products
 
 
         ' ToUpper makes the comparison independent of the case in which the installer reports each
@@ -49,35 +49,35 @@ Module Rutinas
                 Select Case Aplicacion
                     Case CS
                         If product.ToUpper().Contains(PRODUCT_CODE_CONTASOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case ES
                         If product.ToUpper().Contains(PRODUCT_CODE_ESTIMASOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case FS
                         If product.ToUpper().Contains(PRODUCT_CODE_FACTUSOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case GS
                         If product.ToUpper().Contains(PRODUCT_CODE_GESTORSOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case NS
                         If product.ToUpper().Contains(PRODUCT_CODE_NOMINASOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case TP
                         If product.ToUpper().Contains(PRODUCT_CODE_TPVSOL) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case TT
                         If product.ToUpper().Contains(PRODUCT_CODE_TICTACFICHAJE) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                     Case DS
                         If product.ToUpper().Contains(PRODUCT_CODE_WELTEVAN360) Then
-                            Return objShell.ProductInfo(product, "InstallLocation")
+                            Return Instalador.ProductInfo(product, "InstallLocation")
                         End If
                 End Select
             Catch ex As Exception
